@@ -1,0 +1,50 @@
+Option Strict Off
+Option Explicit On 
+Imports System.Web
+Imports System.Web.SessionState
+
+Namespace WebApplication2
+	Partial Public Class [Global] : Inherits System.Web.HttpApplication
+
+	Public Sub New()
+		MyBase.New()
+		InitializeComponent()
+	End Sub
+
+	''' <summary>
+	''' ASP.NET finds these handlers by their names, so renaming one means it is never called.
+	''' </summary>
+	Sub Application_Start(ByVal sender As Object, ByVal e As EventArgs)
+		' Fires when the application is started
+	End Sub
+
+	Sub Session_Start(ByVal sender As Object, ByVal e As EventArgs)
+		' Fires when the session is started
+	End Sub
+
+
+	Sub Application_BeginRequest(ByVal sender As Object, ByVal e As EventArgs)
+		' Fires at the beginning of each request
+	End Sub
+
+	Sub Application_AuthenticateRequest(ByVal sender As Object, ByVal e As EventArgs)
+		' Fires upon attempting to authenticate the use
+	End Sub
+
+	Sub Application_Error(ByVal sender As Object, ByVal e As EventArgs)
+		' Fires when an error occurs
+	End Sub
+
+	''' <summary>
+	''' This is raised only for in-process session state; other session modes never call it.
+	''' </summary>
+	Sub Session_End(ByVal sender As Object, ByVal e As EventArgs)
+		' Fires when the session ends
+	End Sub
+
+	Sub Application_End(ByVal sender As Object, ByVal e As EventArgs)
+		' Fires when the application ends
+	End Sub
+
+	End Class
+End Namespace

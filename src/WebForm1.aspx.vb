@@ -1,0 +1,37 @@
+Option Strict Off
+Option Explicit On
+
+Namespace WebApplication2
+	Public Class WebForm1 : Inherits System.Web.UI.Page
+
+#Region " Web Form ƒfƒUƒΉŒχβάΎυοΔέ¦ "
+
+	'‚±‚Μ•ϊ‚ΝWebƒtƒHΑ²Ό ƒfƒUΑ²Όά‚Ε•KvβέΎυ•ϊ‚Ε‚·B
+	'υΨͺΔέΤΚHƒR[ƒh ƒGƒfΑΐέ‚πg—p‚µ‚Δό‚­‚¾‚³‚­.
+
+	Private Sub InitializeComponent()
+		End Sub
+
+	''' <summary>
+	''' Names must match control IDs in the markup, or the field stays Nothing.
+	''' </summary>
+	Protected WithEvents Button1 As System.Web.UI.WebControls.Button
+	Protected WithEvents LinkButton1 As System.Web.UI.WebControls.LinkButton
+	Protected WithEvents CheckBox1 As System.Web.UI.WebControls.CheckBox
+	Protected WithEvents HyperLink1 As System.Web.UI.WebControls.HyperLink
+	Protected WithEvents ListBox1 As System.Web.UI.WebControls.ListBox
+
+	''' <summary>
+	''' This runs InitializeComponent during Init, so its wiring is done before Page_Load.
+	''' </summary>
+	Private Sub Page_Init(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Init
+		InitializeComponent()
+	End Sub
+
+#End Region
+
+	Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+	End Sub
+
+	End Class
+End Namespace
