@@ -6,10 +6,20 @@ Imports System.Web.SessionState
 Namespace WebApplication2
 	Partial Public Class [Global] : Inherits System.Web.HttpApplication
 
+#Region " Component Designer Generated Code "
+
 	Public Sub New()
 		MyBase.New()
+
+		'This call is required by the Component Designer.
 		InitializeComponent()
+
 	End Sub
+
+	Private Sub InitializeComponent()
+	End Sub
+
+#End Region
 
 	''' <summary>
 	''' ASP.NET finds these handlers by their names, so renaming one means it is never called.
@@ -28,7 +38,7 @@ Namespace WebApplication2
 	End Sub
 
 	Sub Application_AuthenticateRequest(ByVal sender As Object, ByVal e As EventArgs)
-		' Fires upon attempting to authenticate the use
+		' Fires upon attempting to authenticate the user
 	End Sub
 
 	Sub Application_Error(ByVal sender As Object, ByVal e As EventArgs)

@@ -9,7 +9,7 @@ Namespace WebApplication2
 	'‚±‚Μ•ϊ‚ΝWebƒtƒHΑ²Ό ƒfƒUΑ²Όά‚Ε•KvβέΎυ•ϊ‚Ε‚·B
 	'υΨͺΔέΤΚHƒR[ƒh ƒGƒfΑΐέ‚πg—p‚µ‚Δό‚­‚¾‚³‚­.
 
-	Private Sub InitializeComponent()
+	<System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
 		End Sub
 
 	''' <summary>
@@ -25,12 +25,19 @@ Namespace WebApplication2
 	''' This runs InitializeComponent during Init, so its wiring is done before Page_Load.
 	''' </summary>
 	Private Sub Page_Init(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Init
+		'CODEGEN: This method call is required by the Web Form Designer
+		'Do not modify it using the code editor.
 		InitializeComponent()
 	End Sub
 
 #End Region
 
+	''' <summary>
+	''' Runs on postbacks too, after the posted Text1 value is restored; guard initial values with
+	''' IsPostBack so user input isn't overwritten.
+	''' </summary>
 	Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+		'Put user code to initialize the page here
 	End Sub
 
 	End Class
