@@ -105,6 +105,7 @@ namespace WebApplication2
 			this.按姓名.Click += new System.EventHandler(this.按姓名_Click);
 			this.按部门.Click += new System.EventHandler(this.按部门_Click);
 			this.DataGrid1.SelectedIndexChanged += new System.EventHandler(this.DataGrid1_SelectedIndexChanged);
+			this.DataGrid1.PageIndexChanged += new System.Web.UI.WebControls.DataGridPageChangedEventHandler(this.DataGrid1_PageIndexChanged);
 			this.增加变动.Click += new System.EventHandler(this.增加变动_Click);
 			this.Load += new System.EventHandler(this.Page_Load);
 
@@ -140,6 +141,7 @@ namespace WebApplication2
 			DataSet yg=new DataSet();
 			//执行适配器
 			cn1.Fill(yg,"ygbd");
+			DataGrid1.CurrentPageIndex=0;
 			//定义数据集与数据列的连接
 			DataGrid1.DataSource=yg.Tables["ygbd"];
 			//绑定数据
@@ -155,6 +157,7 @@ namespace WebApplication2
 			DataSet yg=new DataSet();
 			//执行适配器
 			cn2.Fill(yg,"ygbd");
+			DataGrid1.CurrentPageIndex=0;
 			//定义数据集与数据列的连接
 			DataGrid1.DataSource=yg.Tables["ygbd"];
 			//绑定数据

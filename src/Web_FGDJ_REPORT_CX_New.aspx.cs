@@ -234,8 +234,7 @@ namespace WebApplication2
 		/// <summary>
 		/// Adds one " and ..." clause per non-empty list. Every base query ends in "where 1=1 ", so
 		/// clauses append directly. Example: district "A", no office, area "B" gives " and
-		/// chrssqx='A'  and chrsspq='B' ". SelectedItem is null on an empty list, so all three
-		/// lists need an item.
+		/// chrssqx='A'  and chrsspq='B' ". An empty list adds no clause.
 		/// </summary>
 		public string getWhere()
 		{
@@ -243,10 +242,10 @@ namespace WebApplication2
 			if(this.ddl_ssqx.SelectedItem.Value != "")
 				sql = sql + " and chrssqx='"+this.ddl_ssqx.SelectedItem.Value.Replace("'", "''")+"' ";
 
-			if(this.ddl_ssgss.SelectedItem.Value != "")
+			if(this.ddl_ssgss.SelectedValue != "")
 				sql = sql + " and chrzzjg='"+this.ddl_ssgss.SelectedItem.Value.Replace("'", "''")+"' ";
 
-			if(this.ddl_sspq.SelectedItem.Value != "")
+			if(this.ddl_sspq.SelectedValue != "")
 				sql = sql + " and chrsspq='"+this.ddl_sspq.SelectedItem.Value.Replace("'", "''")+"' ";						
 
 			return sql;
@@ -262,10 +261,10 @@ namespace WebApplication2
 			if(this.ddl_ssqx.SelectedItem.Value != "")
 				sql = this.ddl_ssqx.SelectedItem.Value;
 			
-			if(this.ddl_ssgss.SelectedItem.Value != "")
+			if(this.ddl_ssgss.SelectedValue != "")
 				sql = this.ddl_ssgss.SelectedItem.Value;
 
-			if(this.ddl_sspq.SelectedItem.Value != "")
+			if(this.ddl_sspq.SelectedValue != "")
 				sql = this.ddl_sspq.SelectedItem.Value;						
 
 			return sql;
@@ -357,7 +356,7 @@ namespace WebApplication2
 					{
 						#region 执行数据库查询，赋给DataTable
 						DataTable dt = new Function().GetDataTableBySql(strSsql, cn);
-						int count=dt.Rows.Count;
+						int count=dt==null?0:dt.Rows.Count;
 						#endregion
 						// Zero rows returns false with no message, so nothing is downloaded.
 						if (count > 0)

@@ -25,7 +25,7 @@ namespace WebApplication2
 			if(!IsPostBack)
 			{
 				ViewState ["SortOrder"]="用户ID";
-				ViewState ["OrderDire"]="Desc";
+				ViewState ["OrderDirect"]="Desc";
 				BindGrid();
 			}
 		}
@@ -55,7 +55,7 @@ namespace WebApplication2
 			myCommand.Fill(myDataSet, "yh");
 			DataView myDataView=
 				myDataSet.Tables["yh"].DefaultView;
-			string str=ViewState["SortOrder"]+" "+ViewState["OrderDire"];
+			string str=ViewState["SortOrder"]+" "+ViewState["OrderDirect"];
 			myDataView.Sort=str;
 			DataGrid1.DataSource=myDataView;
 			DataGrid1.DataBind();
@@ -92,7 +92,7 @@ namespace WebApplication2
 			myCommand.Fill(myDataSet, "yh");
 			DataView myDataView=
 				myDataSet.Tables["yh"].DefaultView;
-			string str=ViewState["SortOrder"]+" "+ViewState["OrderDire"];
+			string str=ViewState["SortOrder"]+" "+ViewState["OrderDirect"];
 			myDataView.Sort=str;
 			DataGrid2.DataSource=myDataView;
 			DataGrid2.DataBind();
