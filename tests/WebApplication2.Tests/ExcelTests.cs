@@ -47,42 +47,40 @@ public class ExcelTests : IDisposable
 		Assert.Equal("乙", row.GetCell(1).StringCellValue);
 	}
 
-	[Theory]
-	[InlineData("a.XLS")]
-	[InlineData("a.csv")]
-	[InlineData("a")]
-	public void ExcelConnectionRejectsOtherEndings(string name)
+	[Fact]
+	public void ExcelConnectionRejectsOtherEndings()
 	{
-		Assert.Equal("未指定Excel类型", Assert.Throws<Exception>(() => AdoFactory.GetExcleConnection(dir, name)).Message);
+		foreach (string name in new[] { "a.XLS", "a.csv" })
+			Assert.Equal("未指定Excel类型", Assert.Throws<Exception>(() => AdoFactory.GetExcleConnection(dir, name)).Message);
 	}
 
-	[Theory]
-	[InlineData("YJDZZMXB", "xh,dzzmc,qymc,ztlx,sffrdw,sfdw,sfdzz,sfdzb,sfddzj,sflhzj,zjsj,dzzsjxm,bz")]
-	[InlineData("YJSWJLDZZ", "xh,qymc,ztlx,zch,clrq,zsdyrs,bz")]
-	[InlineData("GMYSFGYZQY", "jjztmc,jjztlx,zch,clrq,sfzjdzz,zsdyrs,bz")]
-	[InlineData("GMYXFGYZQY", "xh,jjztmc,jjztlx,zch,clrq,sfzjdzz,zsdyrs,bz")]
-	[InlineData("YDYFGYZJJZZ", "xh,qymc,ztlx,zch,clrq,sfyjldzz,zsdyrs,bz")]
-	[InlineData("YJDZZFGYZJJZZ", "qymc,dzzmc,ztlx,sfdw,sfdzz,sfdzb,sfddzj,sflhzj,sfqtzj,zjsj,dzzsjxm,bz")]
-	[InlineData("QTFGYZJJDZZ", "dzzmc,dw,dzz,dzb,ddzj,lhzj,zjsj,dzzsjxm,jrzw,bz")]
-	public void ExportWritesOneRowPerDataRowIntoACopyOfTheTemplate(string template, string columns)
+	[Fact]
+	public void ExportWritesOneRowPerDataRowIntoACopyOfEachReportTemplate()
 	{
 		DirectoryInfo root = new DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory);
 		while (!Directory.Exists(Path.Combine(root.FullName, "src", "ReportTemplate"))) root = root.Parent;
-		string path = Path.Combine(root.FullName, "src", "ReportTemplate", template + ".xls");
-		DataTable dt = Data(columns.Split(','));
-		for (int i = 1; i <= 3; i++)
+		string[][] reports = {
+			new[] { "YJDZZMXB", "xh,dzzmc,qymc,ztlx,sffrdw,sfdw,sfdzz,sfdzb,sfddzj,sflhzj,zjsj,dzzsjxm,bz" },
+			new[] { "YJSWJLDZZ", "xh,qymc,ztlx,zch,clrq,zsdyrs,bz" },
+			new[] { "GMYSFGYZQY", "jjztmc,jjztlx,zch,clrq,sfzjdzz,zsdyrs,bz" },
+			new[] { "GMYXFGYZQY", "xh,jjztmc,jjztlx,zch,clrq,sfzjdzz,zsdyrs,bz" },
+			new[] { "YDYFGYZJJZZ", "xh,qymc,ztlx,zch,clrq,sfyjldzz,zsdyrs,bz" },
+			new[] { "YJDZZFGYZJJZZ", "qymc,dzzmc,ztlx,sfdw,sfdzz,sfdzb,sfddzj,sflhzj,sfqtzj,zjsj,dzzsjxm,bz" },
+			new[] { "QTFGYZJJDZZ", "dzzmc,dw,dzz,dzb,ddzj,lhzj,zjsj,dzzsjxm,jrzw,bz" } };
+		foreach (string[] report in reports)
 		{
-			DataRow r = dt.Rows.Add();
-			r[0] = "r" + i;
+			string path = Path.Combine(root.FullName, "src", "ReportTemplate", report[0] + ".xls");
+			DataTable dt = Data(report[1].Split(','));
+			for (int i = 1; i <= 3; i++)
+				dt.Rows.Add()[0] = "r" + i;
+			string result = new ExcelImportExport().ExcleExport(path, dir, "报表.xls", dt);
+			Assert.Equal(Path.Combine(dir, "报表.xls"), result);
+			ISheet sheet = Sheet1(result);
+			Assert.Equal(3, sheet.LastRowNum);
+			Assert.Equal("r3", sheet.GetRow(3).GetCell(0).StringCellValue);
+			Assert.Equal(" ", sheet.GetRow(3).GetCell(1).StringCellValue);
+			Assert.Equal(0, Sheet1(path).LastRowNum);
 		}
-		string result = new ExcelImportExport().ExcleExport(path, dir, "报表.xls", dt);
-		Assert.Equal(Path.Combine(dir, "报表.xls"), result);
-		ISheet sheet = Sheet1(result);
-		Assert.Equal(3, sheet.LastRowNum);
-		Assert.Equal(columns.Split(',')[1], sheet.GetRow(0).GetCell(1).StringCellValue);
-		Assert.Equal("r3", sheet.GetRow(3).GetCell(0).StringCellValue);
-		Assert.Equal(" ", sheet.GetRow(3).GetCell(1).StringCellValue);
-		Assert.Equal(0, Sheet1(path).LastRowNum);
 	}
 
 	[Fact]

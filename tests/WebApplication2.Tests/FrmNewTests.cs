@@ -26,6 +26,7 @@ public class FrmNewTests
 		string html = site.Get("FrmNew.aspx?customerid=ANATR");
 		Assert.Matches("<input [^>]*value=\"ANATR\"[^>]*disabled", html);
 		Assert.Contains("value=\"Ana Trujillo\"", html);
+		Assert.Contains("value=\"确定\" onclick=\"if((function(){return confirm(", html);
 		string phone = "(5) " + DateTime.Now.Ticks % 10000000;
 		Assert.Contains(Close, Confirm(site, "FrmNew.aspx?customerid=ANATR", "Phone", phone));
 		html = new Site().Get("FrmNew.aspx?customerid=ANATR");
