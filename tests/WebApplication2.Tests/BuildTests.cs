@@ -53,6 +53,7 @@ public class BuildTests
 	{
 		Site site = new Site();
 		Assert.Contains("<span id=\"Label1\">Label</span>", site.Get("WebForm14.aspx"));
+		Assert.Equal("utf-8", site.Response.Content.Headers.ContentType.CharSet);
 		site.Get("Global.asax");
 		Assert.Equal(System.Net.HttpStatusCode.Forbidden, site.Response.StatusCode);
 	}
