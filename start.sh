@@ -18,7 +18,7 @@ for f in "$ROOT"/src/ReportTemplate/*.xls; do
 done
 cd "$RUN"
 pids=()
-trap 'kill "${pids[@]}" 2>/dev/null || true' EXIT INT TERM
+trap 'kill "${pids[@]}" 2>/dev/null; wait' EXIT INT TERM
 dotnet "$ROOT/stubs/SqlServer/bin/SqlServer.dll" "$ROOT/db" "$RUN/data" >sqlserver.log 2>&1 & pids+=($!)
 fastcgi-mono-server4 /applications=/:"$RUN/site/src",/vb:"$RUN/site/vb" /socket=tcp:127.0.0.1:9000 >fastcgi.log 2>&1 & pids+=($!)
 nginx -p "$RUN/" -c "$ROOT/nginx.conf" & pids+=($!)
