@@ -33,18 +33,22 @@ Public Class WebForm3
         selectCMD.Parameters.Add(New OleDbParameter("@id", OleDbType.Integer))
         selectCMD.Parameters("@id").Value = Request.QueryString("id")
         connection.Open()
-        reader = selectCMD.ExecuteReader()
-        reader.Read()
-        ' The content type is whatever the uploading browser reported, stored unchanged by the
-        ' upload page.
-        Response.ContentType = CType(reader("fileContentType"), String)
-        ' nosniff stops the browser from guessing a type other than the one sent, and sandbox runs
-        ' any served HTML without scripts in a separate origin; both headers must be set before
-        ' the body is written.
-        Response.AddHeader("X-Content-Type-Options", "nosniff")
-        Response.AddHeader("Content-Security-Policy", "sandbox")
-        Response.BinaryWrite(CType(reader("filebody"), Byte()))
-        connection.Close()
+        Try
+            reader = selectCMD.ExecuteReader()
+            If reader.Read() Then
+                ' The content type is whatever the uploading browser reported, stored unchanged by the
+                ' upload page.
+                Response.ContentType = CType(reader("fileContentType"), String)
+                ' nosniff stops the browser from guessing a type other than the one sent, and sandbox runs
+                ' any served HTML without scripts in a separate origin; both headers must be set before
+                ' the body is written.
+                Response.AddHeader("X-Content-Type-Options", "nosniff")
+                Response.AddHeader("Content-Security-Policy", "sandbox")
+                Response.BinaryWrite(CType(reader("filebody"), Byte()))
+            End If
+        Finally
+            connection.Close()
+        End Try
     End Sub
 
 End Class
