@@ -84,24 +84,28 @@ namespace WebApplication2
             OracleCommand Comm = AdoFactory.GetCommand();//创建oracle命令
             Comm.CommandText = viSql;//设置SQL
             // The connection is opened before Fill, so Fill leaves it open and the Close calls
-            // below must run; if Fill throws, the connection stays open.
+            // below must run; if Fill throws, the finally block closes it.
             Comm.Connection.Open();//打开数据库连接
-            OracleDataAdapter oda = new OracleDataAdapter(Comm);//连接适配器对象
-            DataSet ds = new DataSet();//数据集
-            oda.Fill(ds, "Data");//填充数据集
-            // Fill with a table name creates the "Data" table even when the query returns no rows,
-            // so the caller gets an empty table rather than null.
-            if (ds.Tables["Data"] != null)//检查表，提取数据
+            try
             {
-                DataTable dt = ds.Tables["Data"];
-                Comm.Connection.Close();//关闭数据库连接
-                return dt;
+                OracleDataAdapter oda = new OracleDataAdapter(Comm);//连接适配器对象
+                DataSet ds = new DataSet();//数据集
+                oda.Fill(ds, "Data");//填充数据集
+                // Fill with a table name creates the "Data" table even when the query returns no rows,
+                // so the caller gets an empty table rather than null.
+                if (ds.Tables["Data"] != null)//检查表，提取数据
+                {
+                    DataTable dt = ds.Tables["Data"];
+                    Comm.Connection.Close();//关闭数据库连接
+                    return dt;
+                }
+                else
+                {
+                    Comm.Connection.Close();//关闭数据库连接
+                    return null;
+                }
             }
-            else
-            {
-                Comm.Connection.Close();//关闭数据库连接
-                return null;
-            }
+            finally { Comm.Connection.Close(); }
         }
         /// <summary>
         /// 获得数据表从数据库中
@@ -115,18 +119,22 @@ namespace WebApplication2
             OracleDataAdapter oda = new OracleDataAdapter(viComm);//连接适配器对象
             DataSet ds = new DataSet();//数据集
             viComm.Connection.Open();//打开数据库连接
-            oda.Fill(ds, "Data");//填充数据集
-            if (ds.Tables["Data"] != null)//检查表，提取数据
+            try
             {
-                DataTable dt = ds.Tables["Data"];
-                viComm.Connection.Close();//关闭数据库连接
-                return dt;
+                oda.Fill(ds, "Data");//填充数据集
+                if (ds.Tables["Data"] != null)//检查表，提取数据
+                {
+                    DataTable dt = ds.Tables["Data"];
+                    viComm.Connection.Close();//关闭数据库连接
+                    return dt;
+                }
+                else
+                {
+                    viComm.Connection.Close();//关闭数据库连接
+                    return null;
+                }
             }
-            else
-            {
-                viComm.Connection.Close();//关闭数据库连接
-                return null;
-            }
+            finally { viComm.Connection.Close(); }
         }
         /// <param name="viTableName">表名或视图名</param>
         /// <param name="viWhere">查询条件不用写where</param>
@@ -179,23 +187,27 @@ namespace WebApplication2
             OracleDataAdapter oda = new OracleDataAdapter(oc);//连接适配器对象
             DataSet ds = new DataSet();//数据集
             oc.Connection.Open();//打开数据库连接
-            oda.Fill(ds);//填充数据集
-            // Indexing Tables[0] throws rather than returning null when Fill created no table, so
-            // the else branch is reached only if that check holds.
-            if (ds.Tables[0] != null)//检查表，提取数据
+            try
             {
-                // The total goes through ToString and int.Parse; a DBNull output gives an empty
-                // string and throws FormatException.
-                TotalRecords = int.Parse(oc.Parameters["p_totalRecords"].Value.ToString());
-                DataTable dt = ds.Tables[0];
-                oc.Connection.Close();//关闭数据库连接
-                return dt;
+                oda.Fill(ds);//填充数据集
+                // Indexing Tables[0] throws rather than returning null when Fill created no table, so
+                // the else branch is reached only if that check holds.
+                if (ds.Tables[0] != null)//检查表，提取数据
+                {
+                    // The total goes through ToString and int.Parse; a DBNull output gives an empty
+                    // string and throws FormatException.
+                    TotalRecords = int.Parse(oc.Parameters["p_totalRecords"].Value.ToString());
+                    DataTable dt = ds.Tables[0];
+                    oc.Connection.Close();//关闭数据库连接
+                    return dt;
+                }
+                else
+                {
+                    oc.Connection.Close();//关闭数据库连接
+                    return null;
+                }
             }
-            else
-            {
-                oc.Connection.Close();//关闭数据库连接
-                return null;
-            }
+            finally { oc.Connection.Close(); }
         }
 
     }

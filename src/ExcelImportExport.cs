@@ -22,6 +22,7 @@ namespace WebApplication2
         /// <param name="viData">数据内容</param>
         public string ExcleExport(string viTempletePath, string viExportFilePath, string viExportFileName, DataTable viData)
         {
+            OleDbCommand viComm = null;
             try
             {
                 //拷贝文件到导出目录
@@ -43,11 +44,11 @@ namespace WebApplication2
                     jyStrColumnsValue += dc.ColumnName.ToString() + ",@";
                 // For columns A and B the text "@A,@B,@" is trimmed to "@A,@B"; column names with
                 // spaces or brackets are not quoted and break the statement.
-                jySB.Append(jyStrColumnsValue.Trim('@').Trim(','));
+                jySB.Append(jyStrColumnsValue.TrimEnd('@').Trim(','));
                 jySB.Append(")");
 
                 //写入数据
-                OleDbCommand viComm = AdoFactory.GetExcelCommand(viExportFilePath, viExportFileName);
+                viComm = AdoFactory.GetExcelCommand(viExportFilePath, viExportFileName);
                 viComm.CommandText = jySB.ToString();
                 OleDbParameterCollection viCollPara = viComm.Parameters;
                 // OLE DB binds parameters by position, so they are added in the same column order
@@ -80,9 +81,9 @@ namespace WebApplication2
             }
             catch (Exception ex)
             {
-               // Any failure returns an empty string, which callers must treat as export failure;
-               // the connection is not closed on this path.
+               // Any failure returns an empty string, which callers must treat as export failure.
                string viErr= ex.StackTrace + "$" + ex.Source + "$" + ex.Message.ToString();
+                if (viComm != null) viComm.Connection.Close();
                 return "";
             }
         }

@@ -199,28 +199,26 @@ namespace WebApplication2
         private string GetXKZXXM(string strSSQX)
         {
             string knxh = "";
-            // The value is read first and the counter is incremented afterwards, so the number
-            // returned is the value before the increment. These are two separate statements with
-            // no transaction around them.
+            // The number returned is the counter's value before the increment; UpdateXXM advances
+            // and reads it in one statement, so two requests never get the same number.
             string strSql = "select lsh from sys_spjg_sxh where chrssqx='" + SqlLiteral(strSSQX) + "'";
             DataView myDataView = new PersistentMechanism.DatabaseManager.DBCommon().ExecSqlResultData(strSql);
             // When the district has no counter row, the method returns "" and nothing is updated.
             if (myDataView.Table.Rows.Count > 0)
             {
-                knxh = numberCode(myDataView.Table.Rows[0][0].ToString());
-                UpdateXXM(strSSQX);
+                knxh = numberCode(UpdateXXM(strSSQX));
             }
             return knxh;
         }
-        private void UpdateXXM(string strSSQX)
+        private string UpdateXXM(string strSSQX)
         {
-            string updatean = "update sys_spjg_sxh set lsh=lsh+1 where chrssqx=@chrssqx";
+            string updatean = "update sys_spjg_sxh set lsh=lsh+1 output inserted.lsh where chrssqx=@chrssqx";
             SqlConnection sqlcon = new SqlConnection(ConfigurationSettings.AppSettings["connstr"]);
             SqlDataAdapter myadap = new SqlDataAdapter(updatean, sqlcon);
             myadap.SelectCommand.Parameters.AddWithValue("@chrssqx", strSSQX ?? "");
             myadap.SelectCommand.Connection.Open();
-            myadap.SelectCommand.ExecuteNonQuery();
-            myadap.SelectCommand.Connection.Close();
+            try { return (Convert.ToInt32(myadap.SelectCommand.ExecuteScalar()) - 1).ToString(); }
+            finally { myadap.SelectCommand.Connection.Close(); }
         }
         private string numberCode(string strXXM)
         {
@@ -1091,11 +1089,10 @@ namespace WebApplication2
 		public string ReturnARodNumber(string nSsqx)
 		{
 			string nReceivedNumber=string.Empty;
-			// Both generators are seeded with the same millisecond value (0-999). The result is
-			// the district code, then a non-negative int, then a number below 1000000, so its
-			// length varies.
-			System.Random nRand=new System.Random(System.DateTime.Now.Millisecond);
-			System.Random nRand1=new System.Random(System.DateTime.Now.Millisecond);
+			// Each generator gets its own random seed. The result is the district code, then a
+			// non-negative int, then a number below 1000000, so its length varies.
+			System.Random nRand=new System.Random(System.Guid.NewGuid().GetHashCode());
+			System.Random nRand1=new System.Random(System.Guid.NewGuid().GetHashCode());
 			nReceivedNumber=nSsqx.ToString().Trim()+nRand.Next() +nRand1.Next(1000000); 
 			return nReceivedNumber;
 		}

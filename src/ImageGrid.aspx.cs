@@ -118,8 +118,8 @@ namespace WebApplication2
 
 			// The connection is opened only for the insert and closed right after it.
 			conn.Open();
-			cmd.ExecuteNonQuery();
-			conn.Close();
+			try { cmd.ExecuteNonQuery(); }
+			finally { conn.Close(); }
 			// Rebinds after the insert, because Page_Load already bound the grid before the click
 			// handler ran.
 			DataBind();

@@ -41,6 +41,7 @@ namespace WebApplication2
 			DataTableCollection ss=myDataSet.Tables;
 			ss.Add(tb);
 			myCommand.Fill(myDataSet, "yh");
+			myConnection.Close();
 			DataGrid1.DataSource=myDataSet.Tables["yh"];
 			DataGrid1.DataBind();
 

@@ -48,6 +48,10 @@ namespace WebApplication2
 			{
 				Response.Write(myception.ToString());
 			}
+			finally
+			{
+				myConnection.Close();
+			}
 		}
 
 		#region Web 窗体设计器生成的代码

@@ -38,6 +38,7 @@ namespace WebApplication2
 			myCommand.SelectCommand=select;//设置查询命令
 			//填充数据集，该数据集中的"yh"表格和数据库中的yh表格的内容完全一样，只不过一个在内存中，一个在硬盘中
 			myCommand.Fill(tb);//把数据表yh中的全部数据提取到tb的替身DataTable中
+			myConnection.Close();
 			//把数据源DataSet绑定到控件中
 			DataGrid1.DataSource=myDataSet.Tables["yh"];
 			DataGrid1.DataBind();

@@ -37,7 +37,7 @@ namespace WebApplication2
 		private void grid() 
 		{
 			//定义连接数据库
-			System.Data.SqlClient.SqlConnection myconnection=new System.Data.SqlClient.SqlConnection("server=localhost;uid=sa;pwd=YOUR_PASSWORD;database=wzf;");
+			System.Data.SqlClient.SqlConnection myconnection=new System.Data.SqlClient.SqlConnection(System.Configuration.ConfigurationSettings.AppSettings["wzf"]);
 			//定义sql 数据适配器
 			System.Data.SqlClient.SqlDataAdapter ygbd=new System.Data.SqlClient.SqlDataAdapter("select * from ygbd" ,myconnection);
 			//定义数据集
@@ -61,7 +61,7 @@ namespace WebApplication2
 			{
 				//实现删除过程
 				//定义连接数据库
-				System.Data.SqlClient.SqlConnection myconnection=new System.Data.SqlClient.SqlConnection("server=localhost;uid=sa;pwd=YOUR_PASSWORD;database=wzf;");
+				System.Data.SqlClient.SqlConnection myconnection=new System.Data.SqlClient.SqlConnection(System.Configuration.ConfigurationSettings.AppSettings["wzf"]);
 				//链接数据库对象
 				myconnection.Open();
 				//删除sql 语句
@@ -129,7 +129,7 @@ namespace WebApplication2
 			grid();
 		}
 	
-		private System.Data.SqlClient.SqlConnection cn=new System.Data.SqlClient.SqlConnection("server=localhost;uid=sa;pwd=YOUR_PASSWORD;database=wzf;");
+		private System.Data.SqlClient.SqlConnection cn=new System.Data.SqlClient.SqlConnection(System.Configuration.ConfigurationSettings.AppSettings["wzf"]);
 		private void 按姓名_Click(object sender, System.EventArgs e)
 		{
 			//定义sql 数据适配器

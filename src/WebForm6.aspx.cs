@@ -50,16 +50,22 @@ namespace WebApplication2
 			dr0["密码"]="new1";
 			dr0["用户名"]="new1";
 			dr0["用户ID"]="new1";
-			aDataTable.Rows.Add(dr0);
+			if(aDataTable.Rows.Find("new1")==null)
+				aDataTable.Rows.Add(dr0);
 			myCommand.Update(myDataSet,"y");
 			dr0=aDataTable.Rows.Find("111");
-			dr0["密码"]="1111";
-			dr0["用户名"]="1111";
-			dr0["用户ID"]="1111";
+			if(dr0!=null)
+			{
+				dr0["密码"]="1111";
+				dr0["用户名"]="1111";
+				dr0["用户ID"]="1111";
+			}
 			myCommand.Update(myDataSet,"y");
 			dr0=aDataTable.Rows.Find("222");
-			dr0.Delete();
+			if(dr0!=null)
+				dr0.Delete();
 			myCommand.Update(myDataSet,"y");
+			myConnection.Close();
 			DataGrid1.DataSource=myDataSet.Tables["y"];
 			DataGrid1.DataBind();
 

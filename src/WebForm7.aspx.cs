@@ -38,6 +38,7 @@ namespace WebApplication2
 			DataTableCollection ss=myDataSet.Tables;
 			ss.Add(tb);
 			myCommand.Fill(myDataSet, "yh");
+			myConnection.Close();
 
 			Repeater1.DataSource=myDataSet.Tables["yh"];
 			Repeater1.DataBind();

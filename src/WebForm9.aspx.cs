@@ -46,6 +46,7 @@ namespace WebApplication2
 			DataTableCollection ss=myDataSet.Tables;
 			ss.Add(tb);
 			myCommand.Fill(myDataSet, "yh");
+			myConnection.Close();
 
 			DataList1.DataSource=myDataSet.Tables["yh"];
 			DataList1.DataBind();

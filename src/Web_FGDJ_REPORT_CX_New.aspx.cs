@@ -184,6 +184,7 @@ namespace WebApplication2
 		private void ddl_ssqx_SelectedIndexChanged(object sender, System.EventArgs e)
 		{	
 			this.BindGss(this.ddl_ssqx.SelectedItem.Value.Trim());
+			this.BindSSPQ(this.ddl_ssqx.SelectedValue.Trim(), this.ddl_ssgss.SelectedValue.Trim());
 		}
 
 		private void ddl_ssgss_SelectedIndexChanged(object sender, System.EventArgs e)
@@ -415,7 +416,7 @@ namespace WebApplication2
 
 		/// <summary>
 		/// Sends the file as an attachment. The name is URL-encoded so non-ASCII names survive the
-		/// header. content-length is read from the file on disk.
+		/// header. content-length is read from the file on disk, and the response ends with the file.
 		/// </summary>
 		public void Download(string viFileURL)
 		{
@@ -426,6 +427,7 @@ namespace WebApplication2
 			Response.ContentType = "application/octet-stream";
 			Response.ContentEncoding=System.Text.Encoding.Default;      
 			Response.WriteFile(viFileURL);	
+			Response.End();
 		}
 	}
 }

@@ -38,12 +38,16 @@ namespace WebApplication2
 		private void Page_Load(object sender, System.EventArgs e)
 		{
 			string yuangname=Request.QueryString["name"];
-			SqlConnection myconnection=new SqlConnection("server=localhost;uid=sa;pwd=YOUR_PASSWORD;database=jalbetro;");
+			SqlConnection myconnection=new SqlConnection(System.Configuration.ConfigurationSettings.AppSettings["jalbetro"]);
 			myconnection.Open();
 			SqlCommand mycomand =new SqlCommand("select name,sex,xueli,dept,nation,zhiwu,zhicheng,borntime,health,computer,marry,graduate,face,waiyu,hometown,hukou,lover,tele,hometele,address,beizhu FROM ygdang where name like @name",myconnection);
 			mycomand.Parameters.Add(new SqlParameter("@name","%"+yuangname+"%"));
 			SqlDataReader mydataread=mycomand.ExecuteReader();
-			mydataread.Read();
+			if(!mydataread.Read())
+			{
+				myconnection.Close();
+				return;
+			}
 			姓名.Text=mydataread["name"].ToString();
 			姓名.DataBind();
 			姓名.Enabled=false;
@@ -107,6 +111,7 @@ namespace WebApplication2
 			备注.Text=mydataread["beizhu"].ToString();
 			备注.DataBind();
 			备注.Enabled=false;
+			myconnection.Close();
 		}
 	
 		#region Web 窗体设计器生成的代码

@@ -53,6 +53,7 @@ namespace WebApplication2
 			DataTableCollection ss=myDataSet.Tables;
 			ss.Add(tb);
 			myCommand.Fill(myDataSet, "yh");
+			myConnection.Close();
 			DataView myDataView=
 				myDataSet.Tables["yh"].DefaultView;
 			string str=ViewState["SortOrder"]+" "+ViewState["OrderDirect"];
@@ -90,6 +91,7 @@ namespace WebApplication2
 			DataTableCollection ss=myDataSet.Tables;
 			ss.Add(tb);
 			myCommand.Fill(myDataSet, "yh");
+			myConnection.Close();
 			DataView myDataView=
 				myDataSet.Tables["yh"].DefaultView;
 			string str=ViewState["SortOrder"]+" "+ViewState["OrderDirect"];
@@ -311,7 +313,7 @@ namespace WebApplication2
 		{
 			string SortField=e.SortExpression;
 			if(ViewState["SortOrder"].ToString()==SortField)
-				ViewState["OrderDirect"]="Desc";
+				ViewState["OrderDirect"]=ViewState["OrderDirect"].ToString()=="Desc"?"Asc":"Desc";
 			else
 			{
 				ViewState["SortOrder"]=e.SortExpression;
@@ -324,7 +326,7 @@ namespace WebApplication2
 		{
 			string SortField=e.SortExpression;
 			if(ViewState["SortOrder"].ToString()==SortField)
-				ViewState["OrderDirect"]="Desc";
+				ViewState["OrderDirect"]=ViewState["OrderDirect"].ToString()=="Desc"?"Asc":"Desc";
 			else
 			{
 				ViewState["SortOrder"]=e.SortExpression;
@@ -372,6 +374,7 @@ namespace WebApplication2
 		}
 		private void Button2_Click(object sender, EventArgs e)
 		{
+			int deleted=0;
 
 			foreach(DataGridItem dr in DataGrid1.Items)
 			{
@@ -394,8 +397,9 @@ namespace WebApplication2
 					delete.CommandType=CommandType.Text;
 					delete.Parameters.Add(new System.Data.OleDb.OleDbParameter("@name",id));
 					delete.ExecuteNonQuery();
+					deleted++;
 					if(DataGrid1.PageCount-DataGrid1.CurrentPageIndex==1
-						&& DataGrid1.Items .Count==1)
+						&& DataGrid1.Items .Count==deleted)
 					{
 						if(DataGrid1.PageCount>1)
 							curPageIndex--;

@@ -30,12 +30,16 @@ namespace WebApplication2
 
 			发送日期.Text=date.ToString();
 			string gw=Request.QueryString["id"];
-			SqlConnection myconnection=new SqlConnection("server=localhost;uid=sa;pwd=YOUR_PASSWORD;database=jalbetro;");
+			SqlConnection myconnection=new SqlConnection(System.Configuration.ConfigurationSettings.AppSettings["jalbetro"]);
 			myconnection.Open();
 			SqlCommand mycomand=new SqlCommand("select * FROM gw where id=@id",myconnection);
 			mycomand.Parameters.Add(new SqlParameter("@id",gw==null ? string.Empty : gw));
 			SqlDataReader mydataread=mycomand.ExecuteReader();
-			mydataread.Read();
+			if(!mydataread.Read())
+			{
+				myconnection.Close();
+				return;
+			}
 			公文标题.Text=mydataread["title"].ToString();
 			公文标题.DataBind();
 			公文标题.Enabled=false;
@@ -54,6 +58,7 @@ namespace WebApplication2
 			公文内容.Text=mydataread["content"].ToString();
 			公文内容.DataBind();
 			公文内容.Enabled=false;
+			myconnection.Close();
 		}
 	
 		#region Web 窗体设计器生成的代码

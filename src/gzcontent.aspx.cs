@@ -38,12 +38,16 @@ namespace WebApplication2
 		{
 			// 在此处放置用户代码以初始化页面
 			string id=Request.QueryString["id"];
-			SqlConnection myconnection=new SqlConnection("server=localhost;uid=sa;pwd=YOUR_PASSWORD;database=jalbetro;");
+			SqlConnection myconnection=new SqlConnection(System.Configuration.ConfigurationSettings.AppSettings["jalbetro"]);
 			myconnection.Open();
 			SqlCommand mycomand=new SqlCommand("select * FROM yggz where id=@id",myconnection);
 			mycomand.Parameters.Add(new SqlParameter("@id",id==null ? string.Empty : id));
 			SqlDataReader mydataread=mycomand.ExecuteReader();
-			mydataread.Read();
+			if(!mydataread.Read())
+			{
+				myconnection.Close();
+				return;
+			}
 			姓名.Text=mydataread["name"].ToString();
 			姓名.DataBind();
 			姓名.Enabled=false;
@@ -107,6 +111,7 @@ namespace WebApplication2
 			备注说明.Text=mydataread["beizhu"].ToString();
 			备注说明.DataBind();
 			备注说明.Enabled=false;
+			myconnection.Close();
 		}
 
 

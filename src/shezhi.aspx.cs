@@ -33,7 +33,7 @@ namespace WebApplication2
 	
 		private void Page_Load(object sender, System.EventArgs e)
 		{
-			SqlConnection myconnection =new SqlConnection("server=localhost;uid=sa;pwd=YOUR_PASSWORD;database=jalbetro;");
+			SqlConnection myconnection =new SqlConnection(System.Configuration.ConfigurationSettings.AppSettings["jalbetro"]);
 			SqlDataAdapter mydataadapter=new SqlDataAdapter("select * from [user]",myconnection);
 			DataSet myset=new DataSet();
 			mydataadapter.Fill(myset,"[user]");
@@ -64,7 +64,7 @@ namespace WebApplication2
 		private void Button1_Click(object sender, System.EventArgs e)
 		{
 			//如果为系统管理员即Session["issa"]为True则可以添加系统用户，否则不可添加
-			SqlConnection myconnection =new SqlConnection("server=localhost;uid=sa;pwd=YOUR_PASSWORD;database=jalbetro;");
+			SqlConnection myconnection =new SqlConnection(System.Configuration.ConfigurationSettings.AppSettings["jalbetro"]);
 			SqlDataAdapter mydataadapter=new SqlDataAdapter("select * from [user]",myconnection);
 			DataSet myset=new DataSet();
 			mydataadapter.Fill(myset,"[user]");
@@ -90,8 +90,8 @@ namespace WebApplication2
 				mycomand.Parameters.Add(new SqlParameter("@age",年龄.Text));
 				mycomand.Parameters.Add(new SqlParameter("@beizhu",备注.Text));
 				mycomand.Parameters.Add(new SqlParameter("@depttele",部门电话.Text));
-				mycomand.ExecuteNonQuery();
-				myconnection.Close();
+				try { mycomand.ExecuteNonQuery(); }
+				finally { myconnection.Close(); }
 				Response.Redirect("tgll.aspx");
 			}
 			else

@@ -64,8 +64,8 @@ namespace WebApplication2
 			insert.Parameters.Add(new System.Data.OleDb.OleDbParameter("@id",TextBox1.Text));
 			insert.Parameters.Add(new System.Data.OleDb.OleDbParameter("@name",TextBox2.Text));
 			insert.Parameters.Add(new System.Data.OleDb.OleDbParameter("@password",TextBox3.Text));
-			insert.ExecuteNonQuery();
-			myConnection.Close();
+			try { insert.ExecuteNonQuery(); }
+			finally { myConnection.Close(); }
 			Response.Redirect("datagrid1.aspx");
 		}
 	}

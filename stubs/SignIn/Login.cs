@@ -20,7 +20,7 @@ namespace SignIn
 			if (request.HttpMethod == "POST")
 			{
 				string user = request.Form["username"] ?? "";
-				object issa = Scalar("server=localhost;uid=sa;pwd=YOUR_PASSWORD;database=jalbetro;",
+				object issa = Scalar(System.Configuration.ConfigurationSettings.AppSettings["jalbetro"],
 					"select issa from [user] where username=@username and password=@password",
 					"@username", user, "@password", request.Form["password"] ?? "");
 				if (issa == null)

@@ -92,6 +92,13 @@ static class TSql
 			else if (w == "getdate" && Lo(t, n) == "(" && Lo(t, Next(t, n)) == ")") { t[Next(t, n)] = t[n] = ""; t[i] = "datetime('now','localtime')"; }
 			else if (w == "delete" && n < t.Count && Ident(t[n]) && Lo(t, n) is not ("from" or "on") && Lo(t, Prev(t, i)) != "on") t.InsertRange(i + 1, new[] { " ", "from" });
 			else if (w == "identity" && i > 0) Identity(t, i);
+			else if (w == "output" && Lo(t, n).StartsWith("inserted."))
+			{
+				// update ... output inserted.c where ... -> update ... where ... returning c
+				int e = t.IndexOf(";", n);
+				t.InsertRange(e < 0 ? t.Count : e, new[] { " returning ", t[n][9..] });
+				t[i] = t[n] = "";
+			}
 		}
 		return t;
 	}

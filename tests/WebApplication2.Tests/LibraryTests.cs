@@ -4,6 +4,7 @@ using System.Collections.Generic;
 using System.Configuration;
 using System.Data;
 using System.Data.SqlClient;
+using System.Linq;
 using System.Web.UI.HtmlControls;
 using System.Web.UI.WebControls;
 using WebApplication2;
@@ -117,6 +118,10 @@ public class LibraryTests
 		Assert.Equal("", f.get_lsh("ZZ"));
 		Assert.Equal("名称预先核准通知书", f.ReturnMcbh("2"));
 		Assert.Matches("^500102[0-9]+$", f.ReturnARodNumber("500102"));
+		Assert.Equal(20, Enumerable.Range(0, 20).Select(i => f.ReturnARodNumber("500102")).Distinct().Count());
+		string[] made = new string[16];
+		System.Threading.Tasks.Parallel.For(0, made.Length, i => made[i] = new Function().getXKZBH("QY", "500102"));
+		Assert.Equal(made.Length, made.Distinct().Count());
 	}
 
 	[Fact]

@@ -89,6 +89,10 @@ public class PageTests
 		Assert.Contains("<td>new1</td><td>new1</td>", html);
 		Assert.Contains("<td>1111</td><td>1111</td>", html);
 		Assert.DoesNotContain("李四", html);
+		Site again = new Site();
+		html = again.Get("WebForm6.aspx");
+		Assert.Equal(System.Net.HttpStatusCode.OK, again.Response.StatusCode);
+		Assert.Equal(1, Regex.Matches(html.Substring(html.IndexOf("修改后")), "<td>new1</td><td>new1</td><td>new1</td>").Count);
 	}
 
 	[Fact]
@@ -125,6 +129,9 @@ public class PageTests
 		html = site.PostBack("datagrid1.aspx", Target(page2, "用户名"), "");
 		string[] names = Regex.Matches(html, "<tr>\\s*<td>[^<]*</td><td>([^<]*)</td>").Cast<Match>().Select(m => m.Groups[1].Value).ToArray();
 		Assert.Equal(names.OrderByDescending(i => i), names);
+		html = site.PostBack("datagrid1.aspx", Target(html, "用户名"), "");
+		names = Regex.Matches(html, "<tr>\\s*<td>[^<]*</td><td>([^<]*)</td>").Cast<Match>().Select(m => m.Groups[1].Value).ToArray();
+		Assert.Equal(names.OrderBy(i => i), names);
 		site.PostBack("datagrid1.aspx", "LinkButton3", "");
 		Assert.EndsWith("添加.aspx", Encoding.UTF8.GetString(Encoding.GetEncoding(28591).GetBytes(site.Location)));
 	}
@@ -151,17 +158,23 @@ public class PageTests
 	[Fact]
 	public void SelectAllThenDeleteRemovesTheCheckedRowsOnly()
 	{
+		// The lowest ids end the grid (sorted descending): A, B and C fill its last page once the rows before them do.
 		string n = N();
+		while (Regex.Matches(new Site().Get("WebForm4.aspx"), "<tr>").Count % 3 != 1)
+			AddUser("pad" + N(), "垫" + N(), "x");
 		foreach (string c in new[] { "A", "B", "C" })
-			AddUser("zzz" + c + n, "全" + c + n, "x");
+			AddUser("000" + n + c, "全" + c + n, "x");
+		int pages = (Regex.Matches(new Site().Get("WebForm4.aspx"), "<tr>").Count - 1) / 3;
 		Site site = new Site();
-		site.Get("datagrid1.aspx");
-		string html = site.PostBack("datagrid1.aspx", "CheckBox2", "", "CheckBox2", "on");
+		string html = site.Get("datagrid1.aspx");
+		site.PostBack("datagrid1.aspx", Target(html, pages.ToString()), "");
+		html = site.PostBack("datagrid1.aspx", "CheckBox2", "", "CheckBox2", "on");
 		string[] boxes = Regex.Matches(html, "type=\"checkbox\" name=\"(DataGrid1[^\"]+)\" checked=\"checked\"").Cast<Match>().Select(m => m.Groups[1].Value).ToArray();
 		Assert.Equal(3, boxes.Length);
 		site.Post("datagrid1.aspx", boxes.SelectMany(b => new[] { b, "on" }).Concat(new[] { "CheckBox2", "on", "Button2", "删除所选" }).ToArray());
+		Assert.Equal(3, Regex.Matches(site.Html, ">编辑</a>").Count);
 		foreach (string c in new[] { "A", "B", "C" })
-			Assert.DoesNotContain("全" + c + n, User("zzz" + c + n));
+			Assert.DoesNotContain("全" + c + n, User("000" + n + c));
 		Assert.Contains("王五", User("333"));
 	}
 
@@ -223,6 +236,8 @@ public class PageTests
 				Assert.Contains("disabled", m.Value);
 			site.PostBack(p[0], p[3], "");
 			Assert.EndsWith(p[4], site.Location);
+			site.Get(p[0].Split('=')[0] + "=999");
+			Assert.Equal(System.Net.HttpStatusCode.OK, site.Response.StatusCode);
 		}
 	}
 

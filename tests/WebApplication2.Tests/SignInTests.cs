@@ -48,6 +48,11 @@ public class SignInTests
 		Assert.Equal("天宇商贸党支部", sheet.GetRow(1).GetCell(1).ToString());
 		site.Post("Web_FGDJ_REPORT_CX_New.aspx", "ddl_ssqx", "500101", "ddl_ssgss", "500101", "ddl_sspq", "", "ddl_bblx", "YJDZZMXB", "btn_Search", "查询");
 		Assert.Null(site.Response.Content.Headers.ContentDisposition);
+		site.PostBack("Web_FGDJ_REPORT_CX_New.aspx", "ddl_ssqx", "", "ddl_ssqx", "500101", "ddl_bblx", "BB1");
+		site.PostBack("Web_FGDJ_REPORT_CX_New.aspx", "ddl_ssgss", "", "ddl_ssqx", "500101", "ddl_ssgss", "50010101", "ddl_bblx", "BB1");
+		html = site.PostBack("Web_FGDJ_REPORT_CX_New.aspx", "ddl_ssqx", "", "ddl_ssqx", "500102", "ddl_ssgss", "50010101", "ddl_sspq", "5001010101", "ddl_bblx", "BB1");
+		Assert.Contains("<option selected=\"selected\" value=\"500102\">", html);
+		Assert.DoesNotContain("万州一所一片区", html);
 	}
 
 	[Fact]
