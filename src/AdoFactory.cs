@@ -83,8 +83,8 @@ namespace WebApplication2
         {
             OracleCommand Comm = AdoFactory.GetCommand();//创建oracle命令
             Comm.CommandText = viSql;//设置SQL
-            // The connection is opened before Fill, so Fill leaves it open and the Close calls
-            // below must run; if Fill throws, the finally block closes it.
+            // The connection is opened before Fill, so Fill leaves it open; the finally block
+            // closes it, whether Fill returns or throws.
             Comm.Connection.Open();//打开数据库连接
             try
             {
@@ -96,12 +96,10 @@ namespace WebApplication2
                 if (ds.Tables["Data"] != null)//检查表，提取数据
                 {
                     DataTable dt = ds.Tables["Data"];
-                    Comm.Connection.Close();//关闭数据库连接
                     return dt;
                 }
                 else
                 {
-                    Comm.Connection.Close();//关闭数据库连接
                     return null;
                 }
             }
@@ -125,12 +123,10 @@ namespace WebApplication2
                 if (ds.Tables["Data"] != null)//检查表，提取数据
                 {
                     DataTable dt = ds.Tables["Data"];
-                    viComm.Connection.Close();//关闭数据库连接
                     return dt;
                 }
                 else
                 {
-                    viComm.Connection.Close();//关闭数据库连接
                     return null;
                 }
             }
@@ -198,12 +194,10 @@ namespace WebApplication2
                     // string and throws FormatException.
                     TotalRecords = int.Parse(oc.Parameters["p_totalRecords"].Value.ToString());
                     DataTable dt = ds.Tables[0];
-                    oc.Connection.Close();//关闭数据库连接
                     return dt;
                 }
                 else
                 {
-                    oc.Connection.Close();//关闭数据库连接
                     return null;
                 }
             }
