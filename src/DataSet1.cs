@@ -1,4 +1,3 @@
-  using Microsoft.VisualBasic.CompilerServices;
   using System;
   using System.Collections;
   using System.ComponentModel;
@@ -30,8 +29,8 @@
               // The schema is stored under "XmlSchema" as a string. When it is present, the typed
               // table is rebuilt from it before the data is read, so rows deserialize into
               // usersRow instances rather than plain DataRows.
-              string s = Conversions.ToString(info.GetValue(
-                  "XmlSchema", typeof(string)));
+              string s = (string)info.GetValue(
+                  "XmlSchema", typeof(string));
               if (s != null) {
                   DataSet set = new DataSet();
                   set.ReadXmlSchema(
@@ -222,14 +221,12 @@
                       this.CaseSensitive =
                           table.CaseSensitive;
                   }
-                  if (StringType.StrCmp(
-                      table.Locale.ToString(),
-                      table.DataSet.Locale.ToString(),
-                      false) != 0) {
+                  if (table.Locale.ToString() !=
+                      table.DataSet.Locale.ToString()) {
                       this.Locale = table.Locale;
                   }
-                  if (StringType.StrCmp(table.Namespace,
-                      table.DataSet.Namespace, false) != 0) {
+                  if (table.Namespace !=
+                      table.DataSet.Namespace) {
                       this.Namespace = table.Namespace;
                   }
                   this.Prefix = table.Prefix;
@@ -544,20 +541,14 @@
               public string email
               {
                   get {
-                      // Reading a DBNull cell makes the conversion throw InvalidCastException,
+                      // Reading a DBNull cell makes the cast throw InvalidCastException,
                       // which is rethrown as StrongTypingException. Callers should check
                       // IsemailNull first.
                       try {
                           return
-                              Conversions.ToString(
-                                  this[this.tableusers.emailColumn]);
+                              (string)this[this.tableusers.emailColumn];
                       }
-                      catch (InvalidCastException exception1) {
-                          // SetProjectError records the exception for the Visual Basic runtime's
-                          // Err object before it is rethrown.
-                          ProjectData.SetProjectError(exception1);
-                          InvalidCastException exception =
-                              exception1;
+                      catch (InvalidCastException exception) {
                           throw new StrongTypingException(
                               "无法获取值，因为它是 DBNull。",
                               exception);
@@ -574,8 +565,7 @@
                       // Id is not wrapped like the other getters. AllowDBNull is false, so a
                       // stored row has a value, although a detached new row may not.
                       return
-                          Conversions.ToInteger(
-                              this[this.tableusers.idColumn]);
+                          (int)this[this.tableusers.idColumn];
                   }
                   set {
                       this[
@@ -587,13 +577,9 @@
                   get {
                       try {
                           return
-                              Conversions.ToString(
-                                  this[this.tableusers.introColumn]);
+                              (string)this[this.tableusers.introColumn];
                       }
-                      catch (InvalidCastException exception1) {
-                          ProjectData.SetProjectError(exception1);
-                          InvalidCastException exception =
-                              exception1;
+                      catch (InvalidCastException exception) {
                           throw new StrongTypingException(
                               "无法获取值，因为它是 DBNull。",
                               exception);
@@ -610,13 +596,9 @@
                   get {
                       try {
                           return
-                              Conversions.ToString(
-                                  this[this.tableusers.nameColumn]);
+                              (string)this[this.tableusers.nameColumn];
                       }
-                      catch (InvalidCastException exception1) {
-                          ProjectData.SetProjectError(exception1);
-                          InvalidCastException exception =
-                              exception1;
+                      catch (InvalidCastException exception) {
                           throw new StrongTypingException(
                               "无法获取值，因为它是 DBNull。",
                               exception);
@@ -631,16 +613,12 @@
               public DateTime submit_date {
                   get {
                       try {
-                          // Conversions.ToDate raises InvalidCastException on DBNull, which is
-                          // turned into StrongTypingException as for the string columns.
+                          // The cast raises InvalidCastException on DBNull, which is turned into
+                          // StrongTypingException as for the string columns.
                           return
-                              Conversions.ToDate(
-                                  this[this.tableusers.submit_dateColumn]);
+                              (DateTime)this[this.tableusers.submit_dateColumn];
                       }
-                      catch (InvalidCastException exception1) {
-                          ProjectData.SetProjectError(exception1);
-                          InvalidCastException exception =
-                              exception1;
+                      catch (InvalidCastException exception) {
                           throw new StrongTypingException(
                               "无法获取值，因为它是 DBNull。",
                               exception);
@@ -657,13 +635,9 @@
                   get {
                       try {
                           return
-                              Conversions.ToString(
-                                  this[this.tableusers.telColumn]);
+                              (string)this[this.tableusers.telColumn];
                       }
-                      catch (InvalidCastException exception1) {
-                          ProjectData.SetProjectError(exception1);
-                          InvalidCastException exception =
-                              exception1;
+                      catch (InvalidCastException exception) {
                           throw new StrongTypingException(
                               "无法获取值，因为它是 DBNull。",
                               exception);
