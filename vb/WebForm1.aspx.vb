@@ -4,10 +4,10 @@ Option Explicit On
 Namespace WebApplication2
 	Public Class WebForm1 : Inherits System.Web.UI.Page
 
-#Region " Web Form ƒfƒUƒΉŒχβάΎυοΔέ¦ "
+#Region " Web Form Designer Generated Code "
 
-	'‚±‚Μ•ϊ‚ΝWebƒtƒHΑ²Ό ƒfƒUΑ²Όά‚Ε•KvβέΎυ•ϊ‚Ε‚·B
-	'υΨͺΔέΤΚHƒR[ƒh ƒGƒfΑΐέ‚πg—p‚µ‚Δό‚­‚¾‚³‚­.
+	'This call is required by the Web Form Designer.
+	'Do not modify it using the code editor.
 
 	<System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
 		End Sub
