@@ -106,7 +106,7 @@ namespace WebApplication2
 			CheckBox2.Checked=false;
 			BindGrid();
 		}
-		public void DataGrid1_PageIndexChanged1(object sender,
+		public void DataGrid2_PageIndexChanged(object sender,
 			DataGridPageChangedEventArgs e)
 		{
 			DataGrid2.CurrentPageIndex=e.NewPageIndex;
@@ -118,7 +118,7 @@ namespace WebApplication2
 			DataGrid1.EditItemIndex=e.Item.ItemIndex;
 			BindGrid();
 		}
-		public void DataGrid1_EditCommand1(object sender,
+		public void DataGrid2_EditCommand(object sender,
 			DataGridCommandEventArgs e)
 		{
 			DataGrid2.EditItemIndex=e.Item.ItemIndex;
@@ -130,7 +130,7 @@ namespace WebApplication2
 			DataGrid1.EditItemIndex=-1;
 			BindGrid();
 		}
-		public void DataGrid1_CancelCommand1(object sender,
+		public void DataGrid2_CancelCommand(object sender,
 			DataGridCommandEventArgs e)
 		{
 			DataGrid2.EditItemIndex=-1;
@@ -167,7 +167,7 @@ namespace WebApplication2
 			myConnection.Close();
 			BindGrid();
 		}
-		public void DataGrid1_DeleteCommand1(object sender,
+		public void DataGrid2_DeleteCommand(object sender,
 			DataGridCommandEventArgs e)
 		{
 			string id=e.Item.Cells[1].Text;
@@ -222,7 +222,7 @@ namespace WebApplication2
 			DataGrid1.EditItemIndex=-1;
 			BindGrid();
 		}
-		public void DataGrid1_UpdateCommand1(object sender,
+		public void DataGrid2_UpdateCommand(object sender,
 			DataGridCommandEventArgs e)
 		{
 			string id=e.Item.Cells[1].Text;
@@ -282,17 +282,17 @@ namespace WebApplication2
 				new System.EventHandler(this.Button1_Click);
 
 			this.DataGrid2.PageIndexChanged+=
-				new DataGridPageChangedEventHandler(this.DataGrid1_PageIndexChanged1);  
+				new DataGridPageChangedEventHandler(this.DataGrid2_PageIndexChanged);  
 			this.DataGrid2.CancelCommand+=
-				new DataGridCommandEventHandler(this.DataGrid1_CancelCommand1);  
+				new DataGridCommandEventHandler(this.DataGrid2_CancelCommand);  
 			this.DataGrid2.EditCommand+=
-				new DataGridCommandEventHandler(this.DataGrid1_EditCommand1);  
+				new DataGridCommandEventHandler(this.DataGrid2_EditCommand);  
 			this.DataGrid2.SortCommand+=
-				new DataGridSortCommandEventHandler(this.DataGrid1_SortCommand1);  
+				new DataGridSortCommandEventHandler(this.DataGrid2_SortCommand);  
 			this.DataGrid2.UpdateCommand+=
-				new DataGridCommandEventHandler(this.DataGrid1_UpdateCommand1);  
+				new DataGridCommandEventHandler(this.DataGrid2_UpdateCommand);  
 			this.DataGrid2.DeleteCommand+=
-				new DataGridCommandEventHandler(this.DataGrid1_DeleteCommand1);
+				new DataGridCommandEventHandler(this.DataGrid2_DeleteCommand);
 			this.DataGrid2.SelectedIndexChanged
 				+=new System.EventHandler(this.DataGrid2_SelectedIndexChanged);
 			this.CheckBox2.CheckedChanged+=
@@ -321,7 +321,7 @@ namespace WebApplication2
 			}
 			BindGrid();
 		}
-		private void DataGrid1_SortCommand1(object source, 
+		private void DataGrid2_SortCommand(object source, 
 			DataGridSortCommandEventArgs e) 
 		{
 			string SortField=e.SortExpression;

@@ -43,13 +43,13 @@ namespace WebApplication2
 		/// </summary>
 		private void InitializeComponent()
 		{    
-			this.主要业务.Click += new System.EventHandler(this.LinkButton3_Click);
+			this.主要业务.Click += new System.EventHandler(this.主要业务_Click);
 			this.Load += new System.EventHandler(this.Page_Load);
 
 		}
 		#endregion
 
-		private void LinkButton3_Click(object sender, System.EventArgs e)
+		private void 主要业务_Click(object sender, System.EventArgs e)
 		{
 		}
 	}
