@@ -34,14 +34,14 @@ namespace WebApplication2
                 jySB.Append("insert into [Sheet1$] (");
                 string jyStrColumnsName = "";
                 foreach (DataColumn dc in viData.Columns)
-                    jyStrColumnsName += dc.ColumnName.ToString() + ",";
+                    jyStrColumnsName += dc.ColumnName + ",";
                 jySB.Append(jyStrColumnsName.Trim(','));
                 jySB.Append(")");
 
                 jySB.Append(" values (");
                 string jyStrColumnsValue = "@";
                 foreach (DataColumn dc in viData.Columns)
-                    jyStrColumnsValue += dc.ColumnName.ToString() + ",@";
+                    jyStrColumnsValue += dc.ColumnName + ",@";
                 // For columns A and B the text "@A,@B,@" is trimmed to "@A,@B"; column names with
                 // spaces or brackets are not quoted and break the statement.
                 jySB.Append(jyStrColumnsValue.TrimEnd('@').Trim(','));
@@ -82,7 +82,7 @@ namespace WebApplication2
             catch (Exception ex)
             {
                // Any failure returns an empty string, which callers must treat as export failure.
-               string viErr= ex.StackTrace + "$" + ex.Source + "$" + ex.Message.ToString();
+               string viErr= ex.StackTrace + "$" + ex.Source + "$" + ex.Message;
                 if (viComm != null) viComm.Connection.Close();
                 return "";
             }

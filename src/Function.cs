@@ -1093,7 +1093,7 @@ namespace WebApplication2
 			// non-negative int, then a number below 1000000, so its length varies.
 			System.Random nRand=new System.Random(System.Guid.NewGuid().GetHashCode());
 			System.Random nRand1=new System.Random(System.Guid.NewGuid().GetHashCode());
-			nReceivedNumber=nSsqx.ToString().Trim()+nRand.Next() +nRand1.Next(1000000); 
+			nReceivedNumber=nSsqx.Trim()+nRand.Next() +nRand1.Next(1000000); 
 			return nReceivedNumber;
 		}
         #endregion
@@ -1333,7 +1333,7 @@ namespace WebApplication2
 				myCommand.Fill(myDataSet, "table");//执行数据查询，并填充数据集对象
 				
 				if(myDataSet.Tables[0].Rows.Count == 1)
-					if(myDataSet.Tables[0].Rows[0]["SFJLDZZ"].ToString().ToUpper() == "Y".ToUpper()) return true;
+					if(myDataSet.Tables[0].Rows[0]["SFJLDZZ"].ToString().ToUpper() == "Y") return true;
 					else return false;
 				else return false;
 			}
@@ -1360,7 +1360,7 @@ namespace WebApplication2
 				myCommand.Fill(myDataSet, "table");//执行数据查询，并填充数据集对象
 				
 				if(myDataSet.Tables[0].Rows.Count == 1)
-					if(myDataSet.Tables[0].Rows[0]["DZZSJBZ"].ToString().ToUpper() == "Y".ToUpper()) return true;
+					if(myDataSet.Tables[0].Rows[0]["DZZSJBZ"].ToString().ToUpper() == "Y") return true;
 					else return false;
 				else return false;
 			}

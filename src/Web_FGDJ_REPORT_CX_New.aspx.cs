@@ -288,7 +288,7 @@ namespace WebApplication2
 				string strSaveFolder = "";
 				string strReportFileName = "";
 
-				string strQxbm = this.ddl_ssqx.SelectedValue.ToString();
+				string strQxbm = this.ddl_ssqx.SelectedValue;
 				strzzjgPath = "D:/ReportTemplate/";
 				strSaveFolder = "D:/Report/";
 				#endregion
@@ -383,7 +383,7 @@ namespace WebApplication2
 			}
 			catch(Exception se)
 			{
-				Page.RegisterStartupScript("xx", "<script language='javascript'>alert('" + se.Message.ToString()  + "！');</script>");
+				Page.RegisterStartupScript("xx", "<script language='javascript'>alert('" + se.Message  + "！');</script>");
 				return false;
 			}
 		}
@@ -394,14 +394,14 @@ namespace WebApplication2
 			string path="";
 			// BB1 and BB2 load a summary page into the frame, passing the district code and name.
 			// Every other type goes to an Excel download.
-			if(this.ddl_bblx.SelectedValue.ToUpper() == "BB1".ToUpper())
+			if(this.ddl_bblx.SelectedValue.ToUpper() == "BB1")
 			{
-				path = "WEB_FGDJ_REPORT1.aspx?chrssqx="+this.ddl_ssqx.SelectedValue.ToString()+"&chrqxmc="+this.ddl_ssqx.SelectedItem.Text.Trim();
+				path = "WEB_FGDJ_REPORT1.aspx?chrssqx="+this.ddl_ssqx.SelectedValue+"&chrqxmc="+this.ddl_ssqx.SelectedItem.Text.Trim();
 				ifr_View.Attributes["src"] = path;
 			}
-			else if (this.ddl_bblx.SelectedValue.ToUpper() == "BB2".ToUpper())
+			else if (this.ddl_bblx.SelectedValue.ToUpper() == "BB2")
 			{
-				path = "WEB_FGDJ_REPORT12.aspx?chrssqx="+this.ddl_ssqx.SelectedValue.ToString()+"&chrqxmc="+this.ddl_ssqx.SelectedItem.Text.Trim();
+				path = "WEB_FGDJ_REPORT12.aspx?chrssqx="+this.ddl_ssqx.SelectedValue+"&chrqxmc="+this.ddl_ssqx.SelectedItem.Text.Trim();
 				ifr_View.Attributes["src"] = path;
 			}
 			else
@@ -422,7 +422,7 @@ namespace WebApplication2
 		{
 			FileInfo fi = new FileInfo(viFileURL); 	
 			Response.Clear();
-			Response.AddHeader("content-disposition","attachment;filename="+Server.UrlEncode(fi.Name.ToString()));
+			Response.AddHeader("content-disposition","attachment;filename="+Server.UrlEncode(fi.Name));
 			Response.AddHeader("content-length",fi.Length.ToString());
 			Response.ContentType = "application/octet-stream";
 			Response.ContentEncoding=System.Text.Encoding.Default;      

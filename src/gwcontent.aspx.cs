@@ -28,7 +28,7 @@ namespace WebApplication2
 		{
 			string date=DateTime.Now.ToLongDateString();
 
-			发送日期.Text=date.ToString();
+			发送日期.Text=date;
 			string gw=Request.QueryString["id"];
 			SqlConnection myconnection=new SqlConnection(System.Configuration.ConfigurationSettings.AppSettings["jalbetro"]);
 			myconnection.Open();

@@ -74,7 +74,7 @@ namespace WebApplication2
 				string sql="insert into [user] (username,name,dept,性别,zhiwu,password,手机,传真,issa,邮编,住宅电话,email,住址,年龄,备注,部门电话)" +
 					"values (@username,@name,@dept,@sex,@zhiwu,@password,@mobile,@fax,@issa,@zip,@hometele,@email,@address,@age,@beizhu,@depttele)";
 				SqlCommand mycomand=new SqlCommand(sql,myconnection);
-				mycomand.Parameters.Add(new SqlParameter("@username",用户名.Text.ToString()));
+				mycomand.Parameters.Add(new SqlParameter("@username",用户名.Text));
 				mycomand.Parameters.Add(new SqlParameter("@name",姓名.Text));
 				mycomand.Parameters.Add(new SqlParameter("@dept",部门.SelectedItem.Text));
 				mycomand.Parameters.Add(new SqlParameter("@sex",性别.SelectedItem.Text));
